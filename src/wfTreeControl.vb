@@ -175,13 +175,25 @@ Public  Class wfTreeControl
 	''' <summary>
 	''' method to check whether there is a next node
 	''' </summary>
-	Public Sub wfIsNextNode()
-	End Sub
+	''' <returns>True when a detail node follows the selected node</returns>
+	Public Function wfIsNextNode() As Boolean
+		Dim intWorkflowStep As Integer
+		For intWorkflowStep = CType(SelectedNode.Tag, Integer) + 1 To pintWorkflowCount
+			If WorkflowData(intWorkflowStep).strRowType = "D" Then Return True
+		Next
+		Return False
+	End Function
 
 
 	''' <summary>
 	''' Checks whether there is a previous node in the workflow
 	''' </summary>
-	Public Sub wfIsPrevNode()
-	End Sub
+	''' <returns>True when a detail node precedes the selected node</returns>
+	Public Function wfIsPrevNode() As Boolean
+		Dim intWorkflowStep As Integer
+		For intWorkflowStep = CType(SelectedNode.Tag, Integer) - 1 To 1 Step -1
+			If WorkflowData(intWorkflowStep).strRowType = "D" Then Return True
+		Next
+		Return False
+	End Function
 End Class

@@ -105,4 +105,19 @@ Public Class wfTreeControlTests
 		tree.wfPrevItem()
 		Assert.Equal("a1", tree.SelectedNode.Text)
 	End Sub
+
+	<Fact>
+	Public Sub IsNextNodeAndIsPrevNodeLookForItemsWithoutMoving()
+		Fill("A:a1", "B:", "C:c1")
+		Assert.Equal({True, False}, {tree.wfIsNextNode(), tree.wfIsPrevNode()})
+		Assert.Same(tree.Nodes(0), tree.SelectedNode)
+		tree.SelectedNode = tree.Nodes(0).Nodes(0)
+		Assert.False(tree.wfIsPrevNode())
+		Dim last As TreeNode = tree.Nodes(2).Nodes(0)
+		tree.SelectedNode = last
+		clicked.Clear()
+		Assert.Equal({False, True}, {tree.wfIsNextNode(), tree.wfIsPrevNode()})
+		Assert.Same(last, tree.SelectedNode)
+		Assert.Empty(clicked)
+	End Sub
 End Class
